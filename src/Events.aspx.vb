@@ -87,7 +87,7 @@ Public Class CP_Events
                 hidEventID.Value = dtMaster.Rows(0)("EventID")
                 txtEventTitle.Text = dtMaster.Rows(0)("EventTitle")
                 txtEventDetail.Content = dtMaster.Rows(0)("EventDetail")
-                hidImage.Value = dtMaster.Rows(0)("EventImage")
+                hidImage.Value = dtMaster.Rows(0)("EventImage").ToString
 
 
                 chkIsActive.Checked = dtMaster.Rows(0)("IsActive")
