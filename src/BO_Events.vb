@@ -69,10 +69,10 @@ Public Class BO_Events
                            EventID, EventTitle, EventDetail, EventDate, IsActive, CompanyID, EventImage, Type, IsLatest, Original_EventID).ExecuteNonQuery()
         End Function
 
-        ' An event may be deleted while it still exists; the message says why it may not.
+        ' An event may be deleted while no images are stored for it (AddEventImages.aspx stores them).
         Public Function CheckDelete(ByRef message As String, EventID As Int64) As Boolean
-            If GetDatabyKey(EventID).Rows.Count = 0 Then
-                message = "This event does not exist any more"
+            If Fill("SELECT EventImageID FROM tblEventImages WHERE EventID = @p0", EventID).Rows.Count > 0 Then
+                message = "This event has images and cannot be deleted"
                 Return False
             End If
             Return True

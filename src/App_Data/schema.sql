@@ -10,6 +10,13 @@ CREATE TABLE IF NOT EXISTS tblEvents (
     IsLatest boolean NOT NULL DEFAULT false
 );
 
+-- The images that AddEventImages.aspx stores for an event; an event that has any is not deleted.
+CREATE TABLE IF NOT EXISTS tblEventImages (
+    EventImageID serial PRIMARY KEY,
+    EventID bigint NOT NULL REFERENCES tblEvents (EventID),
+    EventImage varchar(300) NOT NULL
+);
+
 CREATE TABLE IF NOT EXISTS tblActivityLog (
     LogID serial PRIMARY KEY,
     ActionTypeID integer NOT NULL,
