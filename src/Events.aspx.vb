@@ -125,6 +125,7 @@ Public Class CP_Events
             If FormValidate() = True Then
                 SavetblEvents()
                 BOMaster.Transaction.Commit()
+                BOMaster.Transaction = Nothing
                 lblError.Text = "Data saved successfully!"
                 UpdateLog()
                 ClearMastertblEvents()
@@ -134,7 +135,7 @@ Public Class CP_Events
                 FillGrid()
             End If
         Catch ex As Exception
-            If BOMaster.Connection.State = ConnectionState.Open Then
+            If BOMaster.Connection.State = ConnectionState.Open AndAlso BOMaster.Transaction IsNot Nothing Then
                 BOMaster.Transaction.Rollback()
             End If
             lblError.Text = ex.Message
@@ -226,6 +227,7 @@ Public Class CP_Events
         Dim strParams As String = " "
         row = gvwtblEvents.Rows(e.RowIndex)
         TranID = CType(row.FindControl("hidID"), HiddenField).Value
+        strParams = TranID
         Try
             If BOMaster.tblEvents.CheckDelete(ErrorMessage, TranID) = False Then
                 Throw New Exception(ErrorMessage)
@@ -236,6 +238,7 @@ Public Class CP_Events
                 ActionTypeID = 4
                 BOMaster.tblEvents.DeleteRow(TranID)
                 BOMaster.Transaction.Commit()
+                BOMaster.Transaction = Nothing
                 lblError.Text = "Data Deleted successfully!"
                 strLogDesc = "ID=" & strParams & ";"
                 UpdateLog()
@@ -244,7 +247,7 @@ Public Class CP_Events
                 FillGrid()
             Catch ex As Exception
                 lblError.Text = ex.Message
-                If BOMaster.Connection.State = ConnectionState.Open Then
+                If BOMaster.Connection.State = ConnectionState.Open AndAlso BOMaster.Transaction IsNot Nothing Then
                     BOMaster.Transaction.Rollback()
                 End If
             Finally
