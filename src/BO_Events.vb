@@ -4,7 +4,7 @@ Imports Npgsql
 
 ''' <summary>
 ''' Data layer of the events page on PostgreSQL. The page opens Connection and sets Transaction
-''' around a save or a delete; every command runs inside that transaction while it is open.
+''' around a save or a delete; every command runs inside that transaction until the page drops it after commit.
 ''' </summary>
 Public Class BO_Events
     Public Connection As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("ConnectionString").ConnectionString)
@@ -25,10 +25,7 @@ Public Class BO_Events
 
         ' The values become the parameters @p0, @p1, ... in their order; Nothing goes in as NULL.
         Private Function Command(sql As String, ParamArray values() As Object) As NpgsqlCommand
-            Dim cmd As New NpgsqlCommand(sql, owner.Connection)
-            If owner.Transaction IsNot Nothing AndAlso owner.Transaction.Connection IsNot Nothing Then
-                cmd.Transaction = owner.Transaction
-            End If
+            Dim cmd As New NpgsqlCommand(sql, owner.Connection, owner.Transaction)
             For i As Integer = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("p" & i, If(values(i), DBNull.Value))
             Next
