@@ -294,8 +294,8 @@ Public Class controlpanel_events_aspx
     Private Function __BuildControltxtEventDetail() As AjaxControlToolkit.HTMLEditor.Editor
         Dim editor As New AjaxControlToolkit.HTMLEditor.Editor()
         txtEventDetail = editor
-        CType(editor, Control).ApplyStyleSheetSkin(Me)
-        CType(editor, Control).ID = "txtEventDetail"
+        editor.ApplyStyleSheetSkin(Me)
+        editor.ID = "txtEventDetail"
         editor.Height = New Unit(250.0, UnitType.Pixel)
         editor.Width = New Unit(100.0, UnitType.Percentage)
         Return editor
@@ -356,7 +356,6 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control12(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As Label = DirectCast(sender, Label)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         ' Binding is skipped when the page has no current data item, so the label keeps its
         ' previous text.
         If Me.Page.GetDataItem() IsNot Nothing Then
@@ -411,7 +410,6 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control16(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As Label = DirectCast(sender, Label)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         If Me.Page.GetDataItem() IsNot Nothing Then
             target.Text = Convert.ToString(Me.Eval("EventDetail"), CultureInfo.CurrentCulture)
         End If
@@ -430,7 +428,6 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control17(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As HiddenField = DirectCast(sender, HiddenField)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         If Me.Page.GetDataItem() IsNot Nothing Then
             target.Value = Convert.ToString(Me.Eval("EventID"), CultureInfo.CurrentCulture)
         End If
@@ -488,7 +485,6 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control21(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As Label = DirectCast(sender, Label)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         ' String.Format treats "/" in a custom date format as the current culture's date
         ' separator. The result is day and month as two digits, then a four-digit year, day first.
         ' Unlike the other columns, this binding has no data-item check.
@@ -534,10 +530,9 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control25(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As Image = DirectCast(sender, Image)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         ' The stored EventImage value is appended to a path relative to ~/ControlPanel/. It must
         ' be a file name under ~/EventImages/, not a full path.
-        target.ImageUrl = Convert.ToString("../EventImages/" & Me.Eval("EventImage"), CultureInfo.CurrentCulture)
+        target.ImageUrl = "../EventImages/" & Me.Eval("EventImage")
     End Sub
 
     <DebuggerNonUserCode()>
@@ -587,7 +582,6 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control30(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As CheckBox = DirectCast(sender, CheckBox)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         If Me.Page.GetDataItem() IsNot Nothing Then
             ' CBool throws on a value it cannot convert, so every bound row needs an IsActive
             ' value convertible to Boolean. IsLatest below has the same requirement.
@@ -647,7 +641,6 @@ Public Class controlpanel_events_aspx
 
     Public Sub __DataBinding__control35(ByVal sender As Object, ByVal e As EventArgs)
         Dim target As CheckBox = DirectCast(sender, CheckBox)
-        Dim dataContainer As IDataItemContainer = DirectCast(target.BindingContainer, IDataItemContainer)
         If Me.Page.GetDataItem() IsNot Nothing Then
             target.Checked = CBool(Me.Eval("IsLatest"))
         End If
