@@ -116,7 +116,6 @@ Public Class CP_Events
     End Sub
 
     Protected Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        Dim strLogDesc As String = " "
         Try
             BOMaster.Connection.Open()
             BOMaster.Transaction = BOMaster.Connection.BeginTransaction
@@ -223,7 +222,6 @@ Public Class CP_Events
     Protected Sub gvwtblEvents_RowDeleting(sender As Object, e As GridViewDeleteEventArgs)
         Dim ErrorMessage As String
         Dim row As GridViewRow
-        Dim strRowLog As String = " "
         Dim strParams As String = " "
         row = gvwtblEvents.Rows(e.RowIndex)
         TranID = CType(row.FindControl("hidID"), HiddenField).Value
